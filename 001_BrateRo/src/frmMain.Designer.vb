@@ -40,6 +40,8 @@ Partial Class frmMain
     Dim RibbonGroup1 As Synetors.Win.UltraWinToolbars.RibbonGroup = New Synetors.Win.UltraWinToolbars.RibbonGroup("ImportExport")
     Dim ButtonTool1 As Synetors.Win.UltraWinToolbars.ButtonTool = New Synetors.Win.UltraWinToolbars.ButtonTool("Import")
     Dim ButtonTool2 As Synetors.Win.UltraWinToolbars.ButtonTool = New Synetors.Win.UltraWinToolbars.ButtonTool("Export")
+    Dim RibbonGroup5 As Synetors.Win.UltraWinToolbars.RibbonGroup = New Synetors.Win.UltraWinToolbars.RibbonGroup("DeviceSync")
+    Dim ButtonTool22 As Synetors.Win.UltraWinToolbars.ButtonTool = New Synetors.Win.UltraWinToolbars.ButtonTool("SyncDeviceDatabase")
     Dim LabelTool1 As Synetors.Win.UltraWinToolbars.LabelTool = New Synetors.Win.UltraWinToolbars.LabelTool("SyncState")
     Dim ButtonTool3 As Synetors.Win.UltraWinToolbars.ButtonTool = New Synetors.Win.UltraWinToolbars.ButtonTool("Import")
     Dim Appearance8 As Synetors.Win.Appearance = New Synetors.Win.Appearance()
@@ -93,6 +95,7 @@ Partial Class frmMain
     Me._frmMain_Toolbars_Dock_Area_Bottom = New Synetors.Win.UltraWinToolbars.UltraToolbarsDockArea()
     Me.UltraGridExcelExporter2 = New Synetors.Win.UltraWinGrid.ExcelExport.UltraGridExcelExporter(Me.components)
     Me.tUpdateTimer = New System.Windows.Forms.Timer(Me.components)
+    Me.llUpdateLabel = New System.Windows.Forms.LinkLabel()
     Me.utmToolbar = New Synetors.Win.UltraWinToolbars.UltraToolbarsManager(Me.components)
     Me.UltraToolbarsManager1 = New Synetors.Win.UltraWinToolbars.UltraToolbarsManager(Me.components)
     CType(Me.FileSystemWatcher1, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -203,7 +206,19 @@ Partial Class frmMain
     '
     'tUpdateTimer
     '
+    Me.tUpdateTimer.Enabled = True
     Me.tUpdateTimer.Interval = 3600000
+    '
+    'llUpdateLabel
+    '
+    Me.llUpdateLabel.Dock = System.Windows.Forms.DockStyle.Bottom
+    Me.llUpdateLabel.Location = New System.Drawing.Point(0, 421)
+    Me.llUpdateLabel.Name = "llUpdateLabel"
+    Me.llUpdateLabel.Size = New System.Drawing.Size(708, 13)
+    Me.llUpdateLabel.TabIndex = 17
+    Me.llUpdateLabel.TabStop = True
+    Me.llUpdateLabel.Text = "A newer version of Bratero is available. Click here to update."
+    Me.llUpdateLabel.Visible = False
     '
     'utmToolbar
     '
@@ -219,7 +234,11 @@ Partial Class frmMain
     ButtonTool2.InstanceProps.MinimumSizeOnRibbon = Synetors.Win.UltraWinToolbars.RibbonToolSize.Large
     ButtonTool2.InstanceProps.PreferredSizeOnRibbon = Synetors.Win.UltraWinToolbars.RibbonToolSize.Large
     RibbonGroup1.Tools.AddRange(New Synetors.Win.UltraWinToolbars.ToolBase() {ButtonTool1, ButtonTool2})
-    RibbonTab1.Groups.AddRange(New Synetors.Win.UltraWinToolbars.RibbonGroup() {RibbonGroup1})
+    RibbonGroup5.Caption = "Device Sync"
+    ButtonTool22.InstanceProps.MinimumSizeOnRibbon = Synetors.Win.UltraWinToolbars.RibbonToolSize.Large
+    ButtonTool22.InstanceProps.PreferredSizeOnRibbon = Synetors.Win.UltraWinToolbars.RibbonToolSize.Large
+    RibbonGroup5.Tools.AddRange(New Synetors.Win.UltraWinToolbars.ToolBase() {ButtonTool22})
+    RibbonTab1.Groups.AddRange(New Synetors.Win.UltraWinToolbars.RibbonGroup() {RibbonGroup1, RibbonGroup5})
     Me.utmToolbar.Ribbon.NonInheritedRibbonTabs.AddRange(New Synetors.Win.UltraWinToolbars.RibbonTab() {RibbonTab1})
     Me.utmToolbar.Ribbon.TabItemToolbar.NonInheritedTools.AddRange(New Synetors.Win.UltraWinToolbars.ToolBase() {LabelTool1})
     Me.utmToolbar.Ribbon.Visible = True
@@ -301,6 +320,7 @@ Partial Class frmMain
     Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
     Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
     Me.ClientSize = New System.Drawing.Size(708, 442)
+    Me.Controls.Add(Me.llUpdateLabel)
     Me.Controls.Add(Me.UltraExplorerBar1)
     Me.Controls.Add(Me._frmMain_Toolbars_Dock_Area_Left)
     Me.Controls.Add(Me._frmMain_Toolbars_Dock_Area_Right)
@@ -336,5 +356,6 @@ Partial Class frmMain
   Friend WithEvents UltraGridExcelExporter2 As Synetors.Win.UltraWinGrid.ExcelExport.UltraGridExcelExporter
   Friend WithEvents UltraToolbarsManager1 As Synetors.Win.UltraWinToolbars.UltraToolbarsManager
   Friend WithEvents tUpdateTimer As System.Windows.Forms.Timer
+  Friend WithEvents llUpdateLabel As System.Windows.Forms.LinkLabel
 
 End Class

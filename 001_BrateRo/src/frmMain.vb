@@ -217,6 +217,7 @@ Public Class frmMain
       Dim v = Reflection.Assembly.GetExecutingAssembly.GetName.Version
       Dim v2 = AdvancedInstallerUpdate.GetLatestUpdateVersion
       If v < v2 Then m_blnUpdateAvailable = True Else m_blnUpdateAvailable = False
+      llUpdateLabel.Visible = m_blnUpdateAvailable
 
     Catch ex As Exception
       MessageBox.Show(ex.Message, "Error")
@@ -235,7 +236,7 @@ Public Class frmMain
     End Try
   End Sub
 
-  Private Sub llUpdateLabel_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
+  Private Sub llUpdateLabel_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llUpdateLabel.LinkClicked
     Try
       If m_blnUpdateAvailable Then
         AdvancedInstallerUpdate.PerformUpdate()
