@@ -199,7 +199,7 @@ Public Class Users
     Public Shared Function AddUser(ByVal scConnection As SqlConnection, _
                                     ByVal strUsername As String, _
                                     ByVal strUserRole As String, _
-                                    ByVal bytPasswordHash As Byte) As Users
+                                    ByVal bytPasswordHash() As Byte) As Users
 
         Dim strSelect As String
         Dim usrUser As Users = Nothing
