@@ -181,6 +181,9 @@ Public Class frmMain
 
   Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
     Try
+      UltraExplorerBar1.Groups(0).Items("Products").Enabled = modSettings.Settings.EnableProductMenu
+      UltraExplorerBar1.Groups(0).Items("Vessels").Enabled = modSettings.Settings.EnableVesselMenu
+
       If m_ssserver Is Nothing Then
         m_ssserver = New SyncServer
       End If
