@@ -1,0 +1,16 @@
+Public Class frmIngredients
+
+    ' A new Ingredients row has no Status (the column is NOT NULL) and the earliest date, so
+    ' rows added in the grid start with an empty status and the current time.
+    Private ReadOnly m_gtData As New GridTab(Of Ingredients)(AddressOf Ingredients.LoadAll,
+        Function() New Ingredients() With {.Date = Date.Now, .Status = String.Empty})
+
+    Private Sub frmIngredients_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+        PopulateIngredients()
+    End Sub
+
+    Public Sub PopulateIngredients()
+        m_gtData.Populate(dgvData)
+    End Sub
+
+End Class

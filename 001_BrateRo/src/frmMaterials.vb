@@ -1,0 +1,13 @@
+Public Class frmMaterials
+
+    Private ReadOnly m_gtData As New GridTab(Of Materials)(AddressOf Materials.LoadAll)
+
+    Private Sub frmMaterials_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+        PopulateMaterials()
+    End Sub
+
+    Public Sub PopulateMaterials()
+        m_gtData.Populate(dgvData)
+    End Sub
+
+End Class

@@ -1,0 +1,13 @@
+Public Class frmProducts
+
+    Private ReadOnly m_gtData As New GridTab(Of Products)(AddressOf Products.LoadAll)
+
+    Private Sub frmProducts_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+        PopulateProducts()
+    End Sub
+
+    Public Sub PopulateProducts()
+        m_gtData.Populate(dgvData)
+    End Sub
+
+End Class

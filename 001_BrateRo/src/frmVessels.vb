@@ -1,0 +1,9 @@
+Public Class frmVessels
+
+    Private ReadOnly m_gtData As New GridTab(Of Vessels)(AddressOf Vessels.LoadAll)
+
+    Private Sub frmVessels_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+        m_gtData.Populate(dgvData)
+    End Sub
+
+End Class
