@@ -48,14 +48,19 @@ Public Class TabTests
     End Sub
 
     <Fact>
-    Public Sub ExplorerBarOpensOneTabPerKindAndReopensAClosedOne()
+    Public Sub ExplorerBarFollowsMenuSettingsAndOpensOneTabPerKind()
         Dim tlFree As New TcpListener(IPAddress.Loopback, 0)
         tlFree.Start()
         Settings.SyncPort = CType(tlFree.LocalEndpoint, IPEndPoint).Port
         tlFree.Stop()
+        Settings.EnableVesselMenu = False
         Using scConnection = TestDatabase.Open(), fMain As New frmMain()
             fMain.Show()
-            Dim Click = Sub(strKind As String) fMain.UltraExplorerBar1.Controls.OfType(Of Button)().Single(Function(b) b.Text = strKind).PerformClick()
+            Settings.EnableVesselMenu = True
+            Dim Button = Function(strKind As String) fMain.UltraExplorerBar1.Controls.OfType(Of Button)().Single(Function(b) b.Text = strKind)
+            Dim Click = Sub(strKind As String) Button(strKind).PerformClick()
+            Assert.False(Button("Vessels").Enabled)
+            Assert.True(Button("Products").Enabled)
             Click("Materials")
             Click("Users")
             Click("Materials")
