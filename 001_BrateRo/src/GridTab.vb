@@ -57,9 +57,9 @@ Friend Class GridTab(Of T As {Class, New})
     End Sub
 
     ''' <summary>
-    ''' The blank row the grid adds when its new row is entered is not saved until a cell of it
-    ''' is edited (its first Save inserts it), so a new row left without typing, which the grid
-    ''' removes again, and the extra blank rows Mono's grid adds never reach the database.
+    ''' The blank row that the Add Row button puts in the list through AddNew is not saved until a
+    ''' cell of it is edited (its first Save inserts it), so a row left blank never reaches the
+    ''' database. Rows added to the list any other way are saved at once.
     ''' </summary>
     Private Sub m_blData_RowAdded(ByVal sender As Object, ByVal e As ObservableBindingList(Of T).RowEventArgs(Of T)) Handles m_blData.RowAdded
         If e.Row IsNot m_tGridNew Then

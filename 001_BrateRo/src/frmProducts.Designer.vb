@@ -23,11 +23,13 @@ Partial Class frmProducts
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.dgvData = New System.Windows.Forms.DataGridView()
+        Me.btnAdd = New System.Windows.Forms.Button()
         CType(Me.dgvData, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'dgvData
         '
+        Me.dgvData.AllowUserToAddRows = False
         Me.dgvData.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.dgvData.Dock = System.Windows.Forms.DockStyle.Fill
         Me.dgvData.Location = New System.Drawing.Point(0, 0)
@@ -35,12 +37,23 @@ Partial Class frmProducts
         Me.dgvData.Size = New System.Drawing.Size(800, 450)
         Me.dgvData.TabIndex = 0
         '
+        'btnAdd
+        '
+        Me.btnAdd.Dock = System.Windows.Forms.DockStyle.Top
+        Me.btnAdd.Location = New System.Drawing.Point(0, 0)
+        Me.btnAdd.Name = "btnAdd"
+        Me.btnAdd.Size = New System.Drawing.Size(800, 23)
+        Me.btnAdd.TabIndex = 1
+        Me.btnAdd.Text = "&Add Row"
+        Me.btnAdd.UseVisualStyleBackColor = True
+        '
         'frmProducts
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(800, 450)
         Me.Controls.Add(Me.dgvData)
+        Me.Controls.Add(Me.btnAdd)
         Me.Name = "frmProducts"
         Me.Text = "Products"
         CType(Me.dgvData, System.ComponentModel.ISupportInitialize).EndInit()
@@ -48,4 +61,5 @@ Partial Class frmProducts
 
     End Sub
     Friend WithEvents dgvData As System.Windows.Forms.DataGridView
+    Friend WithEvents btnAdd As System.Windows.Forms.Button
 End Class

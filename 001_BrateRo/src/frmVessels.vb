@@ -6,4 +6,8 @@ Public Class frmVessels
         m_gtData.Populate(dgvData)
     End Sub
 
+    Private Sub btnAdd_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAdd.Click
+        m_gtData.Data.AddNew()
+    End Sub
+
 End Class

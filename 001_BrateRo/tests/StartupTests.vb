@@ -72,13 +72,17 @@ Public Class StartupTests
 
     <Fact>
     Public Sub SettingsFallBackToTheBackupWhenTheFileIsUnreadable()
-        Dim ssSaved As New SettingsStore() With {.UserRole = "Backup role", .ConnectionString = Settings.ConnectionString}
-        ssSaved.SaveSettings()
-        File.WriteAllText(SettingsStore.SettingsFile, "not xml")
+        ' The machine's own settings files are put back afterwards.
+        Dim astrFiles = {SettingsStore.SettingsFile, SettingsStore.SettingsFileBackup}
+        Dim abytKept = astrFiles.Select(Function(f) If(File.Exists(f), File.ReadAllBytes(f), Nothing)).ToArray()
         Try
+            Call New SettingsStore() With {.UserRole = "Backup role"}.SaveSettings()
+            File.WriteAllText(SettingsStore.SettingsFile, "not xml")
             Assert.Equal("Backup role", SettingsStore.LoadSettings().UserRole)
         Finally
-            Settings.SaveSettings()
+            For i As Integer = 0 To 1
+                If abytKept(i) Is Nothing Then File.Delete(astrFiles(i)) Else File.WriteAllBytes(astrFiles(i), abytKept(i))
+            Next
         End Try
     End Sub
 

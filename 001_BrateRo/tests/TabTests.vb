@@ -19,10 +19,10 @@ Public Class TabTests
             Dim blRows = CType(f.dgvData.DataSource, ObservableBindingList(Of Products))
             Assert.Equal(pLoaded.ProductID, blRows.Single().ProductID)
 
-            ' Entering the grid's new row adds a blank row, saved once a cell of it is edited.
+            ' Add Row puts a blank row in the grid, saved once a cell of it is edited.
             ' Mono names generated columns by DisplayName, so the column is found by its property.
             Dim intCode As Integer = f.dgvData.Columns.Cast(Of DataGridViewColumn).Single(Function(c) c.DataPropertyName = "ProductCode").Index
-            f.dgvData.CurrentCell = f.dgvData.Rows(f.dgvData.NewRowIndex).Cells(intCode)
+            f.btnAdd.PerformClick()
             Assert.Equal(1, Scalar(scConnection, "SELECT COUNT(*) FROM [Products]"))
             f.dgvData.Rows(1).Cells(intCode).Value = "P-1"
             blRows.RemoveAt(0)
