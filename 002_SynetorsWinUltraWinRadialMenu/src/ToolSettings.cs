@@ -233,7 +233,11 @@ namespace Synetors.Win.UltraWinRadialMenu
             this.ResetBorderStyleInner();
             this.ResetBorderStyleOuter();
             this.ResetCenterButtonAppearance();
+            this.ResetCenterBackButtonAppearance();
+            this.ResetCenterToggleButtonAppearance();
             this.ResetCenterButtonHotTrackAppearance();
+            this.ResetCenterBackButtonHotTrackAppearance();
+            this.ResetCenterToggleButtonHotTrackAppearance();
             this.ResetColorToolReplaceableColor();
             this.ResetDrillDownButtonAppearance();
             this.ResetDrillDownButtonHotTrackAppearance();
@@ -259,7 +263,9 @@ namespace Synetors.Win.UltraWinRadialMenu
         {
             // This returns true as soon as any one setting or appearance differs from its default,
             // and the || chain stops evaluating at that point.
-            return (((((((((((((((((((((((((base.ShouldSerialize() || this.ShouldSerializeAppearance()) || this.ShouldSerializeBorderStyle()) || this.ShouldSerializeBorderStyleInner()) || this.ShouldSerializeBorderStyleOuter()) || this.ShouldSerializeCenterButtonAppearance()) || this.ShouldSerializeCenterButtonHotTrackAppearance()) || this.ShouldSerializeColorToolReplaceableColor()) || this.ShouldSerializeDrillDownButtonAppearance()) || this.ShouldSerializeDrillDownButtonHotTrackAppearance()) || this.ShouldSerializeHotTrackAppearance()) || this.ShouldSerializeInnerToolAreaAppearance()) || this.ShouldSerializeInnerToolAreaCheckedAppearance()) || this.ShouldSerializeInnerToolAreaHotTrackAppearance()) || this.ShouldSerializeNumericGaugeToolHotTrackNeedleColor()) || this.ShouldSerializeNumericGaugeToolTickmarkColor()) || this.ShouldSerializeNumericGaugeToolTickmarkLabelAppearance()) || this.ShouldSerializeNumericGaugeToolTrackColor1()) || this.ShouldSerializeNumericGaugeToolTrackColor2()) || this.ShouldSerializeNumericGaugeToolValueNeedleColor()) || this.ShouldSerializeNumericToolValueAppearance()) || this.ShouldSerializeNumericToolValueLabelVisible()) || this.ShouldSerializeNumericToolValueLabelOffset()) || this.ShouldSerializeShowToolTips()) || this.ShouldSerializeToolTipAppearance()) || this.ShouldSerializeValueListAppearance());
+            return (((((((((((((((((((((((((base.ShouldSerialize() || this.ShouldSerializeAppearance()) || this.ShouldSerializeBorderStyle()) || this.ShouldSerializeBorderStyleInner()) || this.ShouldSerializeBorderStyleOuter()) || this.ShouldSerializeCenterButtonAppearance()) || this.ShouldSerializeCenterButtonHotTrackAppearance()) || this.ShouldSerializeColorToolReplaceableColor()) || this.ShouldSerializeDrillDownButtonAppearance()) || this.ShouldSerializeDrillDownButtonHotTrackAppearance()) || this.ShouldSerializeHotTrackAppearance()) || this.ShouldSerializeInnerToolAreaAppearance()) || this.ShouldSerializeInnerToolAreaCheckedAppearance()) || this.ShouldSerializeInnerToolAreaHotTrackAppearance()) || this.ShouldSerializeNumericGaugeToolHotTrackNeedleColor()) || this.ShouldSerializeNumericGaugeToolTickmarkColor()) || this.ShouldSerializeNumericGaugeToolTickmarkLabelAppearance()) || this.ShouldSerializeNumericGaugeToolTrackColor1()) || this.ShouldSerializeNumericGaugeToolTrackColor2()) || this.ShouldSerializeNumericGaugeToolValueNeedleColor()) || this.ShouldSerializeNumericToolValueAppearance()) || this.ShouldSerializeNumericToolValueLabelVisible()) || this.ShouldSerializeNumericToolValueLabelOffset()) || this.ShouldSerializeShowToolTips()) || this.ShouldSerializeToolTipAppearance()) || this.ShouldSerializeValueListAppearance())
+                || this.ShouldSerializeCenterBackButtonAppearance() || this.ShouldSerializeCenterToggleButtonAppearance()
+                || this.ShouldSerializeCenterBackButtonHotTrackAppearance() || this.ShouldSerializeCenterToggleButtonHotTrackAppearance();
         }
 
         [LocalizedDescription("LD_ToolSettings_P_Appearance"), DesignerSerializationVisibility(DesignerSerializationVisibility.Visible), LocalizedCategory("LC_Appearance")]
