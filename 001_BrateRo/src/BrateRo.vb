@@ -42,11 +42,7 @@ Public Class Ingredients
     Private m_strMaterialCode As String = String.Empty
     Private m_strBatchNumber As String = String.Empty
     Private m_strProcessOrderNo As String = String.Empty
-    ''' <summary>
-    ''' Unlike the other strings, Status has no initial value, so it is Nothing until it is set or
-    ''' loaded.
-    ''' </summary>
-    Private m_strStatus As String
+    Private m_strStatus As String = String.Empty
     ''' <summary>
     ''' Synced is not written by SetParams, so it is never stored in the database.
     ''' </summary>

@@ -71,22 +71,35 @@ Public Class SyncServer
       m_tlListener.Stop()
       m_tlListener = Nothing
     End If
+
+    'Close the connections that are still open
+    SyncLock m_lstConnections
+      For Each cConnection As Connection In m_lstConnections.ToArray()
+        cConnection.Dispose()
+      Next
+    End SyncLock
   End Sub
 
   Private Sub ConnectionCallback(ByVal ar As IAsyncResult)
+    Dim cClient As TcpClient = Nothing
     Try
       'Get the listener
       If m_tlListener IsNot Nothing Then
         'Accept the connection
-        Dim cClient As TcpClient = m_tlListener.EndAcceptTcpClient(ar)
+        cClient = m_tlListener.EndAcceptTcpClient(ar)
 
         'Create a new connection object
         Dim cConnection As New Connection(Me, cClient, m_eEncoding.GetBytes(m_strSyncPassword))
       End If
     Catch
+      'The connection could not be set up - close the accepted client
+      If cClient IsNot Nothing Then cClient.Close()
     Finally
-      'Queue up another accept
-      If m_tlListener IsNot Nothing Then m_tlListener.BeginAcceptTcpClient(AddressOf ConnectionCallback, Nothing)
+      Try
+        'Queue up another accept
+        If m_tlListener IsNot Nothing Then m_tlListener.BeginAcceptTcpClient(AddressOf ConnectionCallback, Nothing)
+      Catch
+      End Try
     End Try
   End Sub
 
@@ -209,7 +222,8 @@ Public Class SyncServer
             Do Until (m_asAuthStage = AuthStage.Authenticated) OrElse (m_asAuthStage = AuthStage.AuthFailed)
               If Not ProcessAuth() Then Exit Do
             Loop
-          ElseIf m_asAuthStage = AuthStage.Authenticated Then
+          End If
+          If m_asAuthStage = AuthStage.Authenticated Then
             'Process data
             Do While ProcessCommand()
             Loop

@@ -196,6 +196,10 @@ Public Class Users
         Return usrUser
     End Function
 
+    ''' <summary>
+    ''' Returns the user stored under this exact name; when there is none, the user is inserted
+    ''' with an empty salt, so the hash is that of the password alone.
+    ''' </summary>
     Public Shared Function AddUser(ByVal scConnection As SqlConnection, _
                                     ByVal strUsername As String, _
                                     ByVal strUserRole As String, _
@@ -222,6 +226,12 @@ Public Class Users
                 End Try
             End Using
         End Using
+
+        If usrUser Is Nothing Then
+            usrUser = New Users With {.UserName = strUsername, .UserRole = strUserRole, _
+                                      .PasswordHash = bytPasswordHash, .PasswordSalt = New Byte() {}}
+            usrUser.Save(scConnection)
+        End If
 
         Return usrUser
     End Function

@@ -1,9 +1,9 @@
 Public Class frmIngredients
 
-    ' A new Ingredients row has no Status (the column is NOT NULL) and the earliest date, so
-    ' rows added in the grid start with an empty status and the current time.
+    ' A new Ingredients row has the earliest date, so rows added in the grid start with the
+    ' current time.
     Private ReadOnly m_gtData As New GridTab(Of Ingredients)(AddressOf Ingredients.LoadAll,
-        Function() New Ingredients() With {.Date = Date.Now, .Status = String.Empty})
+        Function() New Ingredients() With {.Date = Date.Now})
 
     Private Sub frmIngredients_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         PopulateIngredients()

@@ -139,14 +139,16 @@ Public Class frmMain
 
   ''' <summary>
   ''' The handheld's database arrives as bytes and is worked on in a temporary file. Whatever bytes
-  ''' are left in e.Database when this returns are what the handler hands back.
+  ''' are left in e.Database when this returns are what the handler hands back: the file as the
+  ''' sync left it, even when a step failed, so scans already marked synced are not sent again.
   ''' </summary>
   Private Sub m_ssServer_DataBaseSyncRequest(ByVal sender As Object, ByVal e As SyncServer.DatabaseSyncRequestEventArgs) Handles m_ssserver.DatabaseSyncRequest
 
+    Dim s As String = Path.GetTempFileName
+    Dim blnWritten As Boolean = False
     Try
-      Dim s As String = Path.GetTempFileName
-
       File.WriteAllBytes(s, e.Database)
+      blnWritten = True
 
       Using oMDB As MobileDatabase = New MobileDatabase(s)
         Using oSQL As SqlConnection = New SqlConnection(modSettings.Settings.ConnectionString)
@@ -171,10 +173,11 @@ Public Class frmMain
       ' This runs after both Using blocks have ended, so the file is read only once MobileDatabase
       ' has been disposed. It then replaces the incoming bytes with the changed database.
       e.Database = File.ReadAllBytes(s)
-
-      File.Delete(s)
     Catch ex As Exception
       MessageBox.Show(ex.Message, "Error")
+      If blnWritten Then e.Database = File.ReadAllBytes(s)
+    Finally
+      File.Delete(s)
     End Try
 
   End Sub

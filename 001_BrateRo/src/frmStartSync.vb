@@ -1,6 +1,6 @@
 Imports System.Net
 Public Class frmStartSync
-    Private WithEvents m_ssServer As SyncServer
+    Friend WithEvents m_ssServer As SyncServer
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         m_ssServer = New SyncServer()

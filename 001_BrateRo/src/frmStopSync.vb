@@ -11,7 +11,10 @@ Public Class frmStopSync
     End Sub
 
     Private Sub butStart_Click(sender As Object, e As EventArgs) Handles butStop.Click
-        m_ssServer.StopServer()
+        ' The server to stop is the one that an open start form started.
+        For Each fStart As frmStartSync In Application.OpenForms.OfType(Of frmStartSync)()
+            fStart.m_ssServer.StopServer()
+        Next
     End Sub
 
     Private Sub m_ssServer_DataBaseSyncRequest(sender As Object, e As SyncServer.DatabaseSyncRequestEventArgs) Handles m_ssServer.DatabaseSyncRequest

@@ -23,7 +23,7 @@ Public Class frmTest
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
-        m_blData.RemoveAt(0)
+        If m_blData.Count > 0 Then m_blData.RemoveAt(0)
     End Sub
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click

@@ -166,7 +166,7 @@ Public Class DataClassTests
     End Sub
 
     <Fact>
-    Public Sub Users_GetUserIgnoresCaseAndAddUserFindsTheExistingUser()
+    Public Sub Users_GetUserIgnoresCaseAndAddUserFindsOrAddsTheUser()
         Using scConnection = TestDatabase.Open()
             Dim uAdmin = NewUser("Admin")
             uAdmin.PasswordHash = Enumerable.Range(0, 32).Select(Function(i) CByte(i)).ToArray()
@@ -178,7 +178,10 @@ Public Class DataClassTests
             Assert.Equal(uAdmin.PasswordSalt, uFound.PasswordSalt)
             Assert.Null(Users.GetUser(scConnection, "nobody"))
             Assert.Equal(uAdmin.UserID, Users.AddUser(scConnection, "Admin", "Operator", {1}).UserID)
-            Assert.Null(Users.AddUser(scConnection, "nobody", "Operator", {1}))
+            Dim uAdded = Users.AddUser(scConnection, "nobody", "Operator", frmLogin.HashPassword({}, "pw"))
+            Dim uStored = Users.GetUser(scConnection, "nobody")
+            Assert.Equal(uAdded.UserID, uStored.UserID)
+            Assert.Equal(frmLogin.HashPassword(uStored.PasswordSalt, "pw"), uStored.PasswordHash)
         End Using
     End Sub
 
@@ -194,7 +197,8 @@ Public Class DataClassTests
 
             Ingredients.MarkAllExported(scConnection)
             Assert.Empty(Ingredients.LoadUnexported(scConnection))
-            NewIngredient(dLater, "new").Save(scConnection)
+            ' A new ingredient whose status was never set is stored with an empty one.
+            Call New Ingredients With {.Date = dLater, .BatchNumber = "new"}.Save(scConnection)
             Assert.Equal("new", Ingredients.LoadUnexported(scConnection).Single().BatchNumber)
             Assert.Equal(3, Ingredients.LoadAll(scConnection).Count)
         End Using

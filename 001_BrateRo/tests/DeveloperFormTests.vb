@@ -15,14 +15,17 @@ Public Class DeveloperFormTests
     End Sub
 
     <Fact>
-    Public Sub StartSyncFormStartsTheServerOnItsPort()
-        Using f As New frmStartSync()
+    Public Sub StartSyncFormStartsTheServerAndStopSyncFormStopsIt()
+        Using f As New frmStartSync(), fStop As New frmStopSync()
             f.Show()
             f.butStart.PerformClick()
             Using tcClient As New TcpClient()
                 tcClient.Connect("127.0.0.1", 9001)
                 Assert.True(tcClient.Connected)
             End Using
+            fStop.Show()
+            fStop.butStop.PerformClick()
+            Assert.Throws(Of SocketException)(Function() New TcpClient("127.0.0.1", 9001))
         End Using
     End Sub
 
