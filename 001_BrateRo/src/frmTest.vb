@@ -29,7 +29,7 @@ Public Class frmTest
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
         ' A second click assigns the same string, and the MyData setter raises no PropertyChanged
         ' for an equal value.
-        m_blData(0).Value1 = "basrgcgdsa"
+        If m_blData.Count > 0 Then m_blData(0).Value1 = "basrgcgdsa"
     End Sub
 
     Private Sub m_blData_RowAdded(sender As Object, e As ObservableBindingList(Of MyData).RowEventArgs(Of MyData)) Handles m_blData.RowAdded
