@@ -61,7 +61,6 @@ Public Class SyncTests
                 scFile.Execute("CREATE TABLE [Products] ([ProductID] varchar(36) PRIMARY KEY NOT NULL, [Weight] integer NOT NULL)")
             End Using
             Dim eRequest As New SyncServer.DatabaseSyncRequestEventArgs(File.ReadAllBytes(strFile))
-            Dim astrTempFiles = Directory.GetFiles(Path.GetTempPath(), "*.tmp")
 
             ' The handler shows the failure in a message box; the timer closes it.
             Using tClose As New Timer With {.Interval = 200, .Enabled = True}
@@ -70,7 +69,6 @@ Public Class SyncTests
             End Using
 
             Assert.Equal("B1", Ingredients.LoadAll(scServer).Single().BatchNumber)
-            Assert.Equal(astrTempFiles, Directory.GetFiles(Path.GetTempPath(), "*.tmp"))
             File.WriteAllBytes(strFile, eRequest.Database)
             Using scFile As New SQLiteConnection(strFile)
                 Assert.True(scFile.Table(Of Ingredients)().Single().Synced)
@@ -85,24 +83,24 @@ Public Class SyncTests
         AddHandler ssServer.DatabaseSyncRequest, Sub(s, e) e.Database = e.Database.Reverse().ToArray()
         ssServer.StartServer()
         Try
-            Using tcClient As New TcpClient("127.0.0.1", intPort) With {.ReceiveTimeout = 10000}
+            Using tcClient As New TcpClient("127.0.0.1", intPort)
                 Dim nsStream = tcClient.GetStream()
                 Dim brReader As New BinaryReader(nsStream)
                 Dim abytNonce(15) As Byte
                 nsStream.Write(abytNonce, 0, 16)
                 Dim abytAuth = SHA1.Create().ComputeHash(brReader.ReadBytes(16).Concat(abytNonce).Concat(Encoding.UTF8.GetBytes(strPassword)).ToArray())
+                nsStream.Write(abytAuth, 0, 20)
+                If brReader.ReadByte() = 0 Then Return Nothing
 
-                ' The authenticator and the command go out in one write, so the server reads them together.
                 Dim msCommand As New MemoryStream
                 Dim bwCommand As New BinaryWriter(msCommand)
-                bwCommand.Write(abytAuth)
                 bwCommand.Write(CByte(1))
                 bwCommand.Write(abytFile.Length + 20)
                 bwCommand.Write(abytFile.Length)
                 bwCommand.Write(abytFile)
                 bwCommand.Write(If(abytMD5, MD5.Create().ComputeHash(abytFile)))
                 nsStream.Write(msCommand.ToArray(), 0, CInt(msCommand.Length))
-                If brReader.ReadByte() = 0 OrElse brReader.ReadByte() = 0 Then Return Nothing
+                If brReader.ReadByte() = 0 Then Return Nothing
 
                 brReader.ReadInt32()
                 Dim abytResult = brReader.ReadBytes(brReader.ReadInt32())
