@@ -2,7 +2,6 @@ Imports System.Net
 Imports SQLite
 Imports System.Data.SqlClient
 Imports System.IO
-Imports Valtatia.Forms
 Imports Synetors.Win.UltraWinToolbars
 Imports Synetors.Win.UltraWinExplorerBar
 Imports Synetors.Win
@@ -15,11 +14,11 @@ Public Class frmMain
   Private m_fMaterials As frmMaterials
   Private m_fIngredients As frmIngredients
   Private m_fUsers As frmUsers
-  Private WithEvents m_ssserver As SyncServer
+  Private WithEvents m_ssServer As SyncServer
 
   Private m_blnUpdateAvailable As Boolean = False
 
-  Private Sub UltraExplorerBar1_ItemClick_1(ByVal sender As Object, ByVal e As ItemEventArgs) Handles UltraExplorerBar1.ItemClick
+  Private Sub UltraExplorerBar1_ItemClick(ByVal sender As Object, ByVal e As ItemEventArgs) Handles UltraExplorerBar1.ItemClick
     Try
 
       Select Case e.Item.Key
@@ -77,7 +76,7 @@ Public Class frmMain
 
   End Sub
 
-  Private Sub UltraToolbarsManager1_ToolClick_1(ByVal sender As Object, ByVal e As Synetors.Win.UltraWinToolbars.ToolClickEventArgs) Handles utmToolbar.ToolClick
+  Private Sub utmToolbar_ToolClick(ByVal sender As Object, ByVal e As Synetors.Win.UltraWinToolbars.ToolClickEventArgs) Handles utmToolbar.ToolClick
     Try
       Select Case e.Tool.Key
         Case "Import"
@@ -101,8 +100,8 @@ Public Class frmMain
             End If
           End Using
         Case "SyncDeviceDatabase"
-          Using fDevieSync As frmDeviceSync = New frmDeviceSync
-            fDevieSync.ShowDialog(Me)
+          Using fDeviceSync As frmDeviceSync = New frmDeviceSync
+            fDeviceSync.ShowDialog(Me)
           End Using
 
           'Populating also for possible change in weights for ingredients
@@ -142,15 +141,15 @@ Public Class frmMain
   ''' are left in e.Database when this returns are what the handler hands back: the file as the
   ''' sync left it, even when a step failed, so scans already marked synced are not sent again.
   ''' </summary>
-  Private Sub m_ssServer_DataBaseSyncRequest(ByVal sender As Object, ByVal e As SyncServer.DatabaseSyncRequestEventArgs) Handles m_ssserver.DatabaseSyncRequest
+  Private Sub m_ssServer_DataBaseSyncRequest(ByVal sender As Object, ByVal e As SyncServer.DatabaseSyncRequestEventArgs) Handles m_ssServer.DatabaseSyncRequest
 
-    Dim s As String = Path.GetTempFileName
+    Dim strTempFile As String = Path.GetTempFileName
     Dim blnWritten As Boolean = False
     Try
-      File.WriteAllBytes(s, e.Database)
+      File.WriteAllBytes(strTempFile, e.Database)
       blnWritten = True
 
-      Using oMDB As MobileDatabase = New MobileDatabase(s)
+      Using oMDB As MobileDatabase = New MobileDatabase(strTempFile)
         Using oSQL As SqlConnection = New SqlConnection(modSettings.Settings.ConnectionString)
           oSQL.Open()
 
@@ -172,12 +171,12 @@ Public Class frmMain
 
       ' This runs after both Using blocks have ended, so the file is read only once MobileDatabase
       ' has been disposed. It then replaces the incoming bytes with the changed database.
-      e.Database = File.ReadAllBytes(s)
+      e.Database = File.ReadAllBytes(strTempFile)
     Catch ex As Exception
       MessageBox.Show(ex.Message, "Error")
-      If blnWritten Then e.Database = File.ReadAllBytes(s)
+      If blnWritten Then e.Database = File.ReadAllBytes(strTempFile)
     Finally
-      File.Delete(s)
+      File.Delete(strTempFile)
     End Try
 
   End Sub
@@ -187,17 +186,17 @@ Public Class frmMain
       UltraExplorerBar1.Groups(0).Items("Products").Enabled = modSettings.Settings.EnableProductMenu
       UltraExplorerBar1.Groups(0).Items("Vessels").Enabled = modSettings.Settings.EnableVesselMenu
 
-      If m_ssserver Is Nothing Then
-        m_ssserver = New SyncServer
+      If m_ssServer Is Nothing Then
+        m_ssServer = New SyncServer
       End If
 
       ' IPAddress.Any listens on every network interface. Port and password come from the
       ' settings.
-      m_ssserver.ListenAddress = IPAddress.Any
-      m_ssserver.SyncPort = modSettings.Settings.SyncPort
-      m_ssserver.SyncPassword = modSettings.Settings.SyncPassword
+      m_ssServer.ListenAddress = IPAddress.Any
+      m_ssServer.SyncPort = modSettings.Settings.SyncPort
+      m_ssServer.SyncPassword = modSettings.Settings.SyncPassword
 
-      m_ssserver.StartServer()
+      m_ssServer.StartServer()
       utmToolbar.Tools.Item("SyncState").SharedProps.Caption = "Sync Started"
 
       CheckForUpdates()
@@ -209,8 +208,8 @@ Public Class frmMain
 
   Private Sub frmMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
     Try
-      If Not (m_ssserver Is Nothing) Then
-        m_ssserver.StopServer()
+      If Not (m_ssServer Is Nothing) Then
+        m_ssServer.StopServer()
         utmToolbar.Tools.Item("SyncState").SharedProps.Caption = "Sync Stopped"
       End If
     Catch ex As Exception
@@ -220,9 +219,9 @@ Public Class frmMain
 
   Private Sub CheckForUpdates()
     Try
-      Dim v = Reflection.Assembly.GetExecutingAssembly.GetName.Version
-      Dim v2 = AdvancedInstallerUpdate.GetLatestUpdateVersion
-      If v < v2 Then m_blnUpdateAvailable = True Else m_blnUpdateAvailable = False
+      Dim verCurrent = Reflection.Assembly.GetExecutingAssembly.GetName.Version
+      Dim verLatest = AdvancedInstallerUpdate.GetLatestUpdateVersion
+      If verCurrent < verLatest Then m_blnUpdateAvailable = True Else m_blnUpdateAvailable = False
       llUpdateLabel.Visible = m_blnUpdateAvailable
 
     Catch ex As Exception
