@@ -287,19 +287,19 @@ Public Class Ingredients
         ' stay saved.
         Using scInsert As SqlCommand = CreateInsert(scConnection)
             Using scUpdate As SqlCommand = CreateUpdate(scConnection)
-                For Each InventoryItem As Ingredients In blData
+                For Each IngredientItem As Ingredients In blData
                     ' The flags are cleared only after ExecuteNonQuery returns. An item that fails
                     ' keeps its flags and is tried again on the next save. Items that are neither
                     ' new nor dirty are skipped.
-                    If (InventoryItem.m_blnIsNew) Then
-                        InventoryItem.SetParams(scInsert)
+                    If (IngredientItem.m_blnIsNew) Then
+                        IngredientItem.SetParams(scInsert)
                         scInsert.ExecuteNonQuery()
-                        InventoryItem.m_blnIsNew = False
-                        InventoryItem.m_blnIsDirty = False
-                    ElseIf (InventoryItem.m_blnIsDirty) Then
-                        InventoryItem.SetParams(scUpdate)
+                        IngredientItem.m_blnIsNew = False
+                        IngredientItem.m_blnIsDirty = False
+                    ElseIf (IngredientItem.m_blnIsDirty) Then
+                        IngredientItem.SetParams(scUpdate)
                         scUpdate.ExecuteNonQuery()
-                        InventoryItem.m_blnIsDirty = False
+                        IngredientItem.m_blnIsDirty = False
                     End If
                 Next
             End Using
@@ -309,12 +309,12 @@ Public Class Ingredients
     ' Delete all the Ingredients in a collection
     Public Shared Sub DeleteAll(ByVal scConnection As SqlConnection, ByVal blData As BindingList(Of Ingredients))
         Using scCommand As SqlCommand = CreateDelete(scConnection)
-            For Each InventoryItem As Ingredients In blData
+            For Each IngredientItem As Ingredients In blData
                 ' New items have no row yet, so they are skipped. Deleted items stay in the list
                 ' with IsNew False, so a later Save of an edited one would issue an UPDATE that
                 ' matches no row.
-                If Not InventoryItem.m_blnIsNew Then
-                    scCommand.Parameters("@IngredientID").Value = InventoryItem.m_gIngredientID
+                If Not IngredientItem.m_blnIsNew Then
+                    scCommand.Parameters("@IngredientID").Value = IngredientItem.m_gIngredientID
                     scCommand.ExecuteNonQuery()
                 End If
             Next
@@ -457,8 +457,8 @@ Public Class Materials
         Get
             Return m_gMaterialID
         End Get
-        Set(ByVal gMatrialId As Guid)
-            m_gMaterialID = gMatrialId
+        Set(ByVal gMaterialID As Guid)
+            m_gMaterialID = gMaterialID
         End Set
     End Property
 

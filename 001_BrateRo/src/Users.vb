@@ -270,9 +270,9 @@ Public Class Users
                                 ByVal blData As BindingList(Of Users))
         Using scDelete As SqlCommand = CreateDelete(scConnection)
 
-            For Each oUsers As Users In blData
-                If Not oUsers.m_blnIsNew Then
-                    scDelete.Parameters("@UserID").Value = oUsers.m_gUserID
+            For Each oUser As Users In blData
+                If Not oUser.m_blnIsNew Then
+                    scDelete.Parameters("@UserID").Value = oUser.m_gUserID
                     scDelete.ExecuteNonQuery()
                 End If
             Next

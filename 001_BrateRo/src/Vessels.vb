@@ -50,7 +50,7 @@ Public Class Vessels
                 m_blnIsDirty = True
                 ' CallerMemberName supplies the property name, so the event reports VesselCode or
                 ' VesselName without a literal.
-                RaisedPropertyChanged()
+                RaisePropertyChanged()
             End If
         End Set
     End Property
@@ -64,7 +64,7 @@ Public Class Vessels
             If Not Equals(m_strVesselName, Value) Then
                 m_strVesselName = Value
                 m_blnIsDirty = True
-                RaisedPropertyChanged()
+                RaisePropertyChanged()
             End If
         End Set
     End Property
@@ -97,7 +97,7 @@ Public Class Vessels
 
 #Region " Private Methods "
 
-    Private Sub RaisedPropertyChanged(<Runtime.CompilerServices.CallerMemberName> Optional strPropertyName As String = Nothing)
+    Private Sub RaisePropertyChanged(<Runtime.CompilerServices.CallerMemberName> Optional strPropertyName As String = Nothing)
         RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(strPropertyName))
     End Sub
 
@@ -146,16 +146,16 @@ Public Class Vessels
     Public Shared Sub SaveAll(ByVal scConnection As SqlClient.SqlConnection, ByVal blData As BindingList(Of Vessels))
         Using scInsert As SqlClient.SqlCommand = CreateInsert(scConnection)
             Using scUpdate As SqlClient.SqlCommand = CreateUpdate(scConnection)
-                For Each ref As Vessels In blData
-                    If ref.m_blnIsNew Then
-                        ref.SetParams(scInsert)
+                For Each oVessel As Vessels In blData
+                    If oVessel.m_blnIsNew Then
+                        oVessel.SetParams(scInsert)
                         scInsert.ExecuteNonQuery()
-                        ref.m_blnIsNew = False
-                        ref.m_blnIsDirty = False
-                    ElseIf ref.m_blnIsDirty Then
-                        ref.SetParams(scUpdate)
+                        oVessel.m_blnIsNew = False
+                        oVessel.m_blnIsDirty = False
+                    ElseIf oVessel.m_blnIsDirty Then
+                        oVessel.SetParams(scUpdate)
                         scUpdate.ExecuteNonQuery()
-                        ref.m_blnIsDirty = False
+                        oVessel.m_blnIsDirty = False
                     End If
                 Next
             End Using
@@ -168,9 +168,9 @@ Public Class Vessels
     ''' </summary>
     Public Shared Sub DeleteAll(ByVal scConnection As SqlClient.SqlConnection, ByVal blData As BindingList(Of Vessels))
         Using scCommand As SqlClient.SqlCommand = CreateDelete(scConnection)
-            For Each ref As Vessels In blData
-                If Not ref.m_blnIsNew Then
-                    scCommand.Parameters("@VesselID").Value = ref.m_gVesselID
+            For Each oVessel As Vessels In blData
+                If Not oVessel.m_blnIsNew Then
+                    scCommand.Parameters("@VesselID").Value = oVessel.m_gVesselID
                     scCommand.ExecuteNonQuery()
                 End If
             Next

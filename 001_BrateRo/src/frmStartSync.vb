@@ -2,7 +2,7 @@ Imports System.Net
 Public Class frmStartSync
     Friend WithEvents m_ssServer As SyncServer
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmStartSync_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         m_ssServer = New SyncServer()
         ' IPAddress.Any listens on all local network interfaces, not a single one.
         m_ssServer.ListenAddress = IPAddress.Any

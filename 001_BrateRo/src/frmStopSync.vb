@@ -1,7 +1,7 @@
 Imports System.Net
 Public Class frmStopSync
     Private WithEvents m_ssServer As SyncServer
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmStopSync_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         m_ssServer = New SyncServer()
         ' IPAddress.Any accepts connections on every local network interface.
         m_ssServer.ListenAddress = IPAddress.Any
@@ -10,7 +10,7 @@ Public Class frmStopSync
 
     End Sub
 
-    Private Sub butStart_Click(sender As Object, e As EventArgs) Handles butStop.Click
+    Private Sub butStop_Click(sender As Object, e As EventArgs) Handles butStop.Click
         ' The server to stop is the one that an open start form started.
         For Each fStart As frmStartSync In Application.OpenForms.OfType(Of frmStartSync)()
             fStart.m_ssServer.StopServer()
