@@ -601,7 +601,7 @@ Public Class SyncServer
 
     Private Sub ResizeBuffer()
       'Calculate the new length needed
-      Dim intNewLength As Integer = Int((m_intLength + GROW_SIZE - 1) / 1024.0F) * 1024
+      Dim intNewLength As Integer = Int((m_intLength + GROW_SIZE - 1) / GROW_SIZE) * GROW_SIZE
 
       'Resize the buffer
       If m_abytBuffer.Length <> intNewLength Then ReDim Preserve m_abytBuffer(intNewLength - 1)

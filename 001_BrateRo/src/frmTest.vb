@@ -64,11 +64,11 @@ Public Class frmTest
             If oValue Is Nothing Then
                 strValue = "null"
             ElseIf mi.PropertyType Is GetType(Integer?) Then
-                strValue = CType(CType(oValue, Integer?), Integer).ToString()
+                strValue = CType(oValue, Integer).ToString()
             ElseIf mi.PropertyType Is GetType(Long?) Then
-                strValue = CType(CType(oValue, Long?), Long).ToString()
+                strValue = CType(oValue, Long).ToString()
             ElseIf mi.PropertyType Is GetType(Date?) Then
-                strValue = CType(CType(oValue, Date?), Date).ToString("yyyy/MM/dd HH:mm:ss.fff")
+                strValue = CType(oValue, Date).ToString("yyyy/MM/dd HH:mm:ss.fff")
             ElseIf mi.PropertyType Is GetType(String) Then
                 strValue = If(CType(oValue, String), "null")
             ElseIf mi.PropertyType Is GetType(Date) Then
