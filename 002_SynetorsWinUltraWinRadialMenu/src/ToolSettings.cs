@@ -59,7 +59,7 @@ namespace Synetors.Win.UltraWinRadialMenu
         /// null means no offset has been set. new Point(0, 0) is a value, not null, so assigning it
         /// makes ShouldSerializeNumericToolValueLabelOffset return true and the offset is saved.
         /// </summary>
-        internal static readonly Nullable<Point> DEFAULT_NumericToolValueLabelOffset = null;
+        internal static readonly Point? DEFAULT_NumericToolValueLabelOffset = null;
         internal const DefaultableBoolean DEFAULT_NumericToolValueLabelVisible = DefaultableBoolean.Default;
         private DefaultableBoolean numericToolValueLabelVisible = DefaultableBoolean.Default;
         private const DefaultableBoolean DEFAULT_ShowToolTips = DefaultableBoolean.Default;
@@ -70,7 +70,7 @@ namespace Synetors.Win.UltraWinRadialMenu
         private Color numericGaugeToolTickmarkColor = DEFAULT_NumericGaugeToolTickmarkColor;
         private Color numericGaugeToolHotTrackNeedleColor = DEFAULT_NumericGaugeToolHotTrackNeedleColor;
         private Color numericGaugeToolValueNeedleColor = DEFAULT_NumericGaugeToolValueNeedleColor;
-        private Nullable<Point> numericToolValueLabelOffset = DEFAULT_NumericToolValueLabelOffset;
+        private Point? numericToolValueLabelOffset = DEFAULT_NumericToolValueLabelOffset;
         private Color colorToolReplaceableColor = DEFAULT_ColorToolReplaceableColor;
 
         internal ToolSettings(AppearancesCollection appearances) : base(appearances)
@@ -136,7 +136,7 @@ namespace Synetors.Win.UltraWinRadialMenu
                         break;
 
                     case "NumericToolValueLabelOffset":
-                        Utils.DeserializeProperty<Nullable<Point>>(entry, ref this.numericToolValueLabelOffset);
+                        Utils.DeserializeProperty<Point?>(entry, ref this.numericToolValueLabelOffset);
                         break;
 
                     case "NumericToolValueLabelVisible":
@@ -263,7 +263,26 @@ namespace Synetors.Win.UltraWinRadialMenu
         {
             // This returns true as soon as any one setting or appearance differs from its default,
             // and the || chain stops evaluating at that point.
-            return (((((((((((((((((((((((((base.ShouldSerialize() || this.ShouldSerializeAppearance()) || this.ShouldSerializeBorderStyle()) || this.ShouldSerializeBorderStyleInner()) || this.ShouldSerializeBorderStyleOuter()) || this.ShouldSerializeCenterButtonAppearance()) || this.ShouldSerializeCenterButtonHotTrackAppearance()) || this.ShouldSerializeColorToolReplaceableColor()) || this.ShouldSerializeDrillDownButtonAppearance()) || this.ShouldSerializeDrillDownButtonHotTrackAppearance()) || this.ShouldSerializeHotTrackAppearance()) || this.ShouldSerializeInnerToolAreaAppearance()) || this.ShouldSerializeInnerToolAreaCheckedAppearance()) || this.ShouldSerializeInnerToolAreaHotTrackAppearance()) || this.ShouldSerializeNumericGaugeToolHotTrackNeedleColor()) || this.ShouldSerializeNumericGaugeToolTickmarkColor()) || this.ShouldSerializeNumericGaugeToolTickmarkLabelAppearance()) || this.ShouldSerializeNumericGaugeToolTrackColor1()) || this.ShouldSerializeNumericGaugeToolTrackColor2()) || this.ShouldSerializeNumericGaugeToolValueNeedleColor()) || this.ShouldSerializeNumericToolValueAppearance()) || this.ShouldSerializeNumericToolValueLabelVisible()) || this.ShouldSerializeNumericToolValueLabelOffset()) || this.ShouldSerializeShowToolTips()) || this.ShouldSerializeToolTipAppearance()) || this.ShouldSerializeValueListAppearance())
+            return base.ShouldSerialize() || this.ShouldSerializeAppearance() || this.ShouldSerializeBorderStyle()
+                || this.ShouldSerializeBorderStyleInner() || this.ShouldSerializeBorderStyleOuter()
+                || this.ShouldSerializeCenterButtonAppearance()
+                || this.ShouldSerializeCenterButtonHotTrackAppearance()
+                || this.ShouldSerializeColorToolReplaceableColor()
+                || this.ShouldSerializeDrillDownButtonAppearance()
+                || this.ShouldSerializeDrillDownButtonHotTrackAppearance()
+                || this.ShouldSerializeHotTrackAppearance() || this.ShouldSerializeInnerToolAreaAppearance()
+                || this.ShouldSerializeInnerToolAreaCheckedAppearance()
+                || this.ShouldSerializeInnerToolAreaHotTrackAppearance()
+                || this.ShouldSerializeNumericGaugeToolHotTrackNeedleColor()
+                || this.ShouldSerializeNumericGaugeToolTickmarkColor()
+                || this.ShouldSerializeNumericGaugeToolTickmarkLabelAppearance()
+                || this.ShouldSerializeNumericGaugeToolTrackColor1()
+                || this.ShouldSerializeNumericGaugeToolTrackColor2()
+                || this.ShouldSerializeNumericGaugeToolValueNeedleColor()
+                || this.ShouldSerializeNumericToolValueAppearance()
+                || this.ShouldSerializeNumericToolValueLabelVisible()
+                || this.ShouldSerializeNumericToolValueLabelOffset() || this.ShouldSerializeShowToolTips()
+                || this.ShouldSerializeToolTipAppearance() || this.ShouldSerializeValueListAppearance()
                 || this.ShouldSerializeCenterBackButtonAppearance() || this.ShouldSerializeCenterToggleButtonAppearance()
                 || this.ShouldSerializeCenterBackButtonHotTrackAppearance() || this.ShouldSerializeCenterToggleButtonHotTrackAppearance();
         }
@@ -274,11 +293,11 @@ namespace Synetors.Win.UltraWinRadialMenu
             get
             {
                 // Slot 0, the first id in AppearanceManagerPropIds.
-                return base.AppearanceManager.GetAppearance(0);
+                return this.GetAppearance(ToolSettingsPropertyIds.Appearance);
             }
             set
             {
-                base.AppearanceManager.SetAppearance(0, value);
+                base.AppearanceManager.SetAppearance((int)ToolSettingsPropertyIds.Appearance, value);
             }
         }
 
@@ -301,13 +320,13 @@ namespace Synetors.Win.UltraWinRadialMenu
         /// </summary>
         protected internal bool ShouldSerializeAppearance()
         {
-            return base.AppearanceManager.ShouldSerializeAppearance(0);
+            return base.AppearanceManager.ShouldSerializeAppearance((int)ToolSettingsPropertyIds.Appearance);
         }
 
         [EditorBrowsable(EditorBrowsableState.Advanced)]
         public void ResetAppearance()
         {
-            base.AppearanceManager.ResetAppearance(0);
+            base.AppearanceManager.ResetAppearance((int)ToolSettingsPropertyIds.Appearance);
         }
 
         [LocalizedDescription("LD_ToolSettings_P_BorderStyle"), LocalizedCategory("LC_Appearance")]
@@ -418,11 +437,11 @@ namespace Synetors.Win.UltraWinRadialMenu
                 // Slots 2 to 7 are the centre button appearances, in the same order as
                 // AppearanceManagerPropIds: normal, back and toggle, then their three hot-track
                 // variants.
-                return base.AppearanceManager.GetAppearance(2);
+                return this.GetAppearance(ToolSettingsPropertyIds.CenterButtonAppearance);
             }
             set
             {
-                base.AppearanceManager.SetAppearance(2, value);
+                base.AppearanceManager.SetAppearance((int)ToolSettingsPropertyIds.CenterButtonAppearance, value);
             }
         }
 
@@ -437,13 +456,13 @@ namespace Synetors.Win.UltraWinRadialMenu
 
         protected internal bool ShouldSerializeCenterButtonAppearance()
         {
-            return base.AppearanceManager.ShouldSerializeAppearance(2);
+            return base.AppearanceManager.ShouldSerializeAppearance((int)ToolSettingsPropertyIds.CenterButtonAppearance);
         }
 
         [EditorBrowsable(EditorBrowsableState.Advanced)]
         public void ResetCenterButtonAppearance()
         {
-            base.AppearanceManager.ResetAppearance(2);
+            base.AppearanceManager.ResetAppearance((int)ToolSettingsPropertyIds.CenterButtonAppearance);
         }
 
         [LocalizedDescription("LD_ToolSettings_P_CenterBackButtonAppearance"), LocalizedCategory("LC_Appearance"), DesignerSerializationVisibility(DesignerSerializationVisibility.Visible)]
@@ -451,11 +470,11 @@ namespace Synetors.Win.UltraWinRadialMenu
         {
             get
             {
-                return base.AppearanceManager.GetAppearance(3);
+                return this.GetAppearance(ToolSettingsPropertyIds.CenterBackButtonAppearance);
             }
             set
             {
-                base.AppearanceManager.SetAppearance(3, value);
+                base.AppearanceManager.SetAppearance((int)ToolSettingsPropertyIds.CenterBackButtonAppearance, value);
             }
         }
 
@@ -470,13 +489,13 @@ namespace Synetors.Win.UltraWinRadialMenu
 
         protected internal bool ShouldSerializeCenterBackButtonAppearance()
         {
-            return base.AppearanceManager.ShouldSerializeAppearance(3);
+            return base.AppearanceManager.ShouldSerializeAppearance((int)ToolSettingsPropertyIds.CenterBackButtonAppearance);
         }
 
         [EditorBrowsable(EditorBrowsableState.Advanced)]
         public void ResetCenterBackButtonAppearance()
         {
-            base.AppearanceManager.ResetAppearance(3);
+            base.AppearanceManager.ResetAppearance((int)ToolSettingsPropertyIds.CenterBackButtonAppearance);
         }
 
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Visible), LocalizedDescription("LD_ToolSettings_P_CenterToggleButtonAppearance"), LocalizedCategory("LC_Appearance")]
@@ -484,11 +503,11 @@ namespace Synetors.Win.UltraWinRadialMenu
         {
             get
             {
-                return base.AppearanceManager.GetAppearance(4);
+                return this.GetAppearance(ToolSettingsPropertyIds.CenterToggleButtonAppearance);
             }
             set
             {
-                base.AppearanceManager.SetAppearance(4, value);
+                base.AppearanceManager.SetAppearance((int)ToolSettingsPropertyIds.CenterToggleButtonAppearance, value);
             }
         }
 
@@ -503,13 +522,13 @@ namespace Synetors.Win.UltraWinRadialMenu
 
         protected internal bool ShouldSerializeCenterToggleButtonAppearance()
         {
-            return base.AppearanceManager.ShouldSerializeAppearance(4);
+            return base.AppearanceManager.ShouldSerializeAppearance((int)ToolSettingsPropertyIds.CenterToggleButtonAppearance);
         }
 
         [EditorBrowsable(EditorBrowsableState.Advanced)]
         public void ResetCenterToggleButtonAppearance()
         {
-            base.AppearanceManager.ResetAppearance(4);
+            base.AppearanceManager.ResetAppearance((int)ToolSettingsPropertyIds.CenterToggleButtonAppearance);
         }
 
         [LocalizedCategory("LC_Appearance"), LocalizedDescription("LD_ToolSettings_P_CenterButtonHotTrackAppearance"), DesignerSerializationVisibility(DesignerSerializationVisibility.Visible)]
@@ -517,11 +536,11 @@ namespace Synetors.Win.UltraWinRadialMenu
         {
             get
             {
-                return base.AppearanceManager.GetAppearance(5);
+                return this.GetAppearance(ToolSettingsPropertyIds.CenterButtonHotTrackAppearance);
             }
             set
             {
-                base.AppearanceManager.SetAppearance(5, value);
+                base.AppearanceManager.SetAppearance((int)ToolSettingsPropertyIds.CenterButtonHotTrackAppearance, value);
             }
         }
 
@@ -536,13 +555,13 @@ namespace Synetors.Win.UltraWinRadialMenu
 
         protected internal bool ShouldSerializeCenterButtonHotTrackAppearance()
         {
-            return base.AppearanceManager.ShouldSerializeAppearance(5);
+            return base.AppearanceManager.ShouldSerializeAppearance((int)ToolSettingsPropertyIds.CenterButtonHotTrackAppearance);
         }
 
         [EditorBrowsable(EditorBrowsableState.Advanced)]
         public void ResetCenterButtonHotTrackAppearance()
         {
-            base.AppearanceManager.ResetAppearance(5);
+            base.AppearanceManager.ResetAppearance((int)ToolSettingsPropertyIds.CenterButtonHotTrackAppearance);
         }
 
         [LocalizedCategory("LC_Appearance"), DesignerSerializationVisibility(DesignerSerializationVisibility.Visible), LocalizedDescription("LD_ToolSettings_P_CenterBackButtonHotTrackAppearance")]
@@ -550,11 +569,11 @@ namespace Synetors.Win.UltraWinRadialMenu
         {
             get
             {
-                return base.AppearanceManager.GetAppearance(6);
+                return this.GetAppearance(ToolSettingsPropertyIds.CenterBackButtonHotTrackAppearance);
             }
             set
             {
-                base.AppearanceManager.SetAppearance(6, value);
+                base.AppearanceManager.SetAppearance((int)ToolSettingsPropertyIds.CenterBackButtonHotTrackAppearance, value);
             }
         }
 
@@ -569,13 +588,13 @@ namespace Synetors.Win.UltraWinRadialMenu
 
         protected internal bool ShouldSerializeCenterBackButtonHotTrackAppearance()
         {
-            return base.AppearanceManager.ShouldSerializeAppearance(6);
+            return base.AppearanceManager.ShouldSerializeAppearance((int)ToolSettingsPropertyIds.CenterBackButtonHotTrackAppearance);
         }
 
         [EditorBrowsable(EditorBrowsableState.Advanced)]
         public void ResetCenterBackButtonHotTrackAppearance()
         {
-            base.AppearanceManager.ResetAppearance(6);
+            base.AppearanceManager.ResetAppearance((int)ToolSettingsPropertyIds.CenterBackButtonHotTrackAppearance);
         }
 
         [LocalizedCategory("LC_Appearance"), DesignerSerializationVisibility(DesignerSerializationVisibility.Visible), LocalizedDescription("LD_ToolSettings_P_CenterToggleButtonHotTrackAppearance")]
@@ -583,11 +602,11 @@ namespace Synetors.Win.UltraWinRadialMenu
         {
             get
             {
-                return base.AppearanceManager.GetAppearance(7);
+                return this.GetAppearance(ToolSettingsPropertyIds.CenterToggleButtonHotTrackAppearance);
             }
             set
             {
-                base.AppearanceManager.SetAppearance(7, value);
+                base.AppearanceManager.SetAppearance((int)ToolSettingsPropertyIds.CenterToggleButtonHotTrackAppearance, value);
             }
         }
 
@@ -602,13 +621,13 @@ namespace Synetors.Win.UltraWinRadialMenu
 
         protected internal bool ShouldSerializeCenterToggleButtonHotTrackAppearance()
         {
-            return base.AppearanceManager.ShouldSerializeAppearance(7);
+            return base.AppearanceManager.ShouldSerializeAppearance((int)ToolSettingsPropertyIds.CenterToggleButtonHotTrackAppearance);
         }
 
         [EditorBrowsable(EditorBrowsableState.Advanced)]
         public void ResetCenterToggleButtonHotTrackAppearance()
         {
-            base.AppearanceManager.ResetAppearance(7);
+            base.AppearanceManager.ResetAppearance((int)ToolSettingsPropertyIds.CenterToggleButtonHotTrackAppearance);
         }
 
         [LocalizedDescription("LD_ToolSettings_P_ColorToolReplaceableColor"), LocalizedCategory("LC_Appearance")]
@@ -647,13 +666,11 @@ namespace Synetors.Win.UltraWinRadialMenu
         {
             get
             {
-                // The getter goes through the enum id while the setter uses the literal 8, so both
-                // must name the same slot.
                 return this.GetAppearance(ToolSettingsPropertyIds.DrillDownButtonAppearance);
             }
             set
             {
-                base.AppearanceManager.SetAppearance(8, value);
+                base.AppearanceManager.SetAppearance((int)ToolSettingsPropertyIds.DrillDownButtonAppearance, value);
             }
         }
 
@@ -668,13 +685,13 @@ namespace Synetors.Win.UltraWinRadialMenu
 
         protected internal bool ShouldSerializeDrillDownButtonAppearance()
         {
-            return base.AppearanceManager.ShouldSerializeAppearance(8);
+            return base.AppearanceManager.ShouldSerializeAppearance((int)ToolSettingsPropertyIds.DrillDownButtonAppearance);
         }
 
         [EditorBrowsable(EditorBrowsableState.Advanced)]
         public void ResetDrillDownButtonAppearance()
         {
-            base.AppearanceManager.ResetAppearance(8);
+            base.AppearanceManager.ResetAppearance((int)ToolSettingsPropertyIds.DrillDownButtonAppearance);
         }
 
         [LocalizedCategory("LC_Appearance"), LocalizedDescription("LD_ToolSettings_P_DrillDownButtonHotTrackAppearance"), DesignerSerializationVisibility(DesignerSerializationVisibility.Visible)]
@@ -686,7 +703,7 @@ namespace Synetors.Win.UltraWinRadialMenu
             }
             set
             {
-                base.AppearanceManager.SetAppearance(9, value);
+                base.AppearanceManager.SetAppearance((int)ToolSettingsPropertyIds.DrillDownButtonHotTrackAppearance, value);
             }
         }
 
@@ -701,13 +718,13 @@ namespace Synetors.Win.UltraWinRadialMenu
 
         protected internal bool ShouldSerializeDrillDownButtonHotTrackAppearance()
         {
-            return base.AppearanceManager.ShouldSerializeAppearance(9);
+            return base.AppearanceManager.ShouldSerializeAppearance((int)ToolSettingsPropertyIds.DrillDownButtonHotTrackAppearance);
         }
 
         [EditorBrowsable(EditorBrowsableState.Advanced)]
         public void ResetDrillDownButtonHotTrackAppearance()
         {
-            base.AppearanceManager.ResetAppearance(9);
+            base.AppearanceManager.ResetAppearance((int)ToolSettingsPropertyIds.DrillDownButtonHotTrackAppearance);
         }
 
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Visible), LocalizedDescription("LD_ToolSettings_P_HotTrackAppearance"), LocalizedCategory("LC_Appearance")]
@@ -717,11 +734,11 @@ namespace Synetors.Win.UltraWinRadialMenu
             {
                 // Slot 1. The hot-track appearance sits right after Appearance in the array, even
                 // though its property appears later in this file.
-                return base.AppearanceManager.GetAppearance(1);
+                return this.GetAppearance(ToolSettingsPropertyIds.HotTrackAppearance);
             }
             set
             {
-                base.AppearanceManager.SetAppearance(1, value);
+                base.AppearanceManager.SetAppearance((int)ToolSettingsPropertyIds.HotTrackAppearance, value);
             }
         }
 
@@ -736,13 +753,13 @@ namespace Synetors.Win.UltraWinRadialMenu
 
         protected internal bool ShouldSerializeHotTrackAppearance()
         {
-            return base.AppearanceManager.ShouldSerializeAppearance(1);
+            return base.AppearanceManager.ShouldSerializeAppearance((int)ToolSettingsPropertyIds.HotTrackAppearance);
         }
 
         [EditorBrowsable(EditorBrowsableState.Advanced)]
         public void ResetHotTrackAppearance()
         {
-            base.AppearanceManager.ResetAppearance(1);
+            base.AppearanceManager.ResetAppearance((int)ToolSettingsPropertyIds.HotTrackAppearance);
         }
 
         [LocalizedDescription("LD_ToolSettings_P_InnerToolAreaAppearance"), DesignerSerializationVisibility(DesignerSerializationVisibility.Visible), LocalizedCategory("LC_Appearance")]
@@ -754,7 +771,7 @@ namespace Synetors.Win.UltraWinRadialMenu
             }
             set
             {
-                base.AppearanceManager.SetAppearance(10, value);
+                base.AppearanceManager.SetAppearance((int)ToolSettingsPropertyIds.InnerToolAreaAppearance, value);
             }
         }
 
@@ -769,13 +786,13 @@ namespace Synetors.Win.UltraWinRadialMenu
 
         protected internal bool ShouldSerializeInnerToolAreaAppearance()
         {
-            return base.AppearanceManager.ShouldSerializeAppearance(10);
+            return base.AppearanceManager.ShouldSerializeAppearance((int)ToolSettingsPropertyIds.InnerToolAreaAppearance);
         }
 
         [EditorBrowsable(EditorBrowsableState.Advanced)]
         public void ResetInnerToolAreaAppearance()
         {
-            base.AppearanceManager.ResetAppearance(10);
+            base.AppearanceManager.ResetAppearance((int)ToolSettingsPropertyIds.InnerToolAreaAppearance);
         }
 
         [LocalizedDescription("LD_ToolSettings_P_InnerToolAreaCheckedAppearance"), LocalizedCategory("LC_Appearance"), DesignerSerializationVisibility(DesignerSerializationVisibility.Visible)]
@@ -787,7 +804,7 @@ namespace Synetors.Win.UltraWinRadialMenu
             }
             set
             {
-                base.AppearanceManager.SetAppearance(11, value);
+                base.AppearanceManager.SetAppearance((int)ToolSettingsPropertyIds.InnerToolAreaCheckedAppearance, value);
             }
         }
 
@@ -802,13 +819,13 @@ namespace Synetors.Win.UltraWinRadialMenu
 
         protected internal bool ShouldSerializeInnerToolAreaCheckedAppearance()
         {
-            return base.AppearanceManager.ShouldSerializeAppearance(11);
+            return base.AppearanceManager.ShouldSerializeAppearance((int)ToolSettingsPropertyIds.InnerToolAreaCheckedAppearance);
         }
 
         [EditorBrowsable(EditorBrowsableState.Advanced)]
         public void ResetInnerToolAreaCheckedAppearance()
         {
-            base.AppearanceManager.ResetAppearance(11);
+            base.AppearanceManager.ResetAppearance((int)ToolSettingsPropertyIds.InnerToolAreaCheckedAppearance);
         }
 
         [LocalizedCategory("LC_Appearance"), DesignerSerializationVisibility(DesignerSerializationVisibility.Visible), LocalizedDescription("LD_ToolSettings_P_InnerToolAreaHotTrackAppearance")]
@@ -820,7 +837,7 @@ namespace Synetors.Win.UltraWinRadialMenu
             }
             set
             {
-                base.AppearanceManager.SetAppearance(12, value);
+                base.AppearanceManager.SetAppearance((int)ToolSettingsPropertyIds.InnerToolAreaHotTrackAppearance, value);
             }
         }
 
@@ -835,13 +852,13 @@ namespace Synetors.Win.UltraWinRadialMenu
 
         protected internal bool ShouldSerializeInnerToolAreaHotTrackAppearance()
         {
-            return base.AppearanceManager.ShouldSerializeAppearance(12);
+            return base.AppearanceManager.ShouldSerializeAppearance((int)ToolSettingsPropertyIds.InnerToolAreaHotTrackAppearance);
         }
 
         [EditorBrowsable(EditorBrowsableState.Advanced)]
         public void ResetInnerToolAreaHotTrackAppearance()
         {
-            base.AppearanceManager.ResetAppearance(12);
+            base.AppearanceManager.ResetAppearance((int)ToolSettingsPropertyIds.InnerToolAreaHotTrackAppearance);
         }
 
         [LocalizedDescription("LD_ToolSettings_P_NumericGaugeToolTrackColor1"), LocalizedCategory("LC_Appearance")]
@@ -969,8 +986,7 @@ namespace Synetors.Win.UltraWinRadialMenu
             }
             set
             {
-                // 0x10 is 16, the last position in AppearanceManagerPropIds.
-                base.AppearanceManager.SetAppearance(0x10, value);
+                base.AppearanceManager.SetAppearance((int)ToolSettingsPropertyIds.NumericGaugeToolTickmarkLabelAppearance, value);
             }
         }
 
@@ -985,13 +1001,13 @@ namespace Synetors.Win.UltraWinRadialMenu
 
         protected internal bool ShouldSerializeNumericGaugeToolTickmarkLabelAppearance()
         {
-            return base.AppearanceManager.ShouldSerializeAppearance(0x10);
+            return base.AppearanceManager.ShouldSerializeAppearance((int)ToolSettingsPropertyIds.NumericGaugeToolTickmarkLabelAppearance);
         }
 
         [EditorBrowsable(EditorBrowsableState.Advanced)]
         public void ResetNumericGaugeToolTickmarkLabelAppearance()
         {
-            base.AppearanceManager.ResetAppearance(0x10);
+            base.AppearanceManager.ResetAppearance((int)ToolSettingsPropertyIds.NumericGaugeToolTickmarkLabelAppearance);
         }
 
         [LocalizedCategory("LC_Appearance"), LocalizedDescription("LD_ToolSettings_P_NumericGaugeToolValueNeedleColor")]
@@ -1028,11 +1044,11 @@ namespace Synetors.Win.UltraWinRadialMenu
         {
             get
             {
-                return base.AppearanceManager.GetAppearance(13);
+                return this.GetAppearance(ToolSettingsPropertyIds.NumericToolValueAppearance);
             }
             set
             {
-                base.AppearanceManager.SetAppearance(13, value);
+                base.AppearanceManager.SetAppearance((int)ToolSettingsPropertyIds.NumericToolValueAppearance, value);
             }
         }
 
@@ -1047,17 +1063,17 @@ namespace Synetors.Win.UltraWinRadialMenu
 
         protected internal bool ShouldSerializeNumericToolValueAppearance()
         {
-            return base.AppearanceManager.ShouldSerializeAppearance(13);
+            return base.AppearanceManager.ShouldSerializeAppearance((int)ToolSettingsPropertyIds.NumericToolValueAppearance);
         }
 
         [EditorBrowsable(EditorBrowsableState.Advanced)]
         public void ResetNumericToolValueAppearance()
         {
-            base.AppearanceManager.ResetAppearance(13);
+            base.AppearanceManager.ResetAppearance((int)ToolSettingsPropertyIds.NumericToolValueAppearance);
         }
 
         [LocalizedDescription("LD_ToolSettings_P_NumericToolValueLabelOffset"), LocalizedCategory("LC_Layout")]
-        public Nullable<Point> NumericToolValueLabelOffset
+        public Point? NumericToolValueLabelOffset
         {
             get
             {
@@ -1065,7 +1081,7 @@ namespace Synetors.Win.UltraWinRadialMenu
             }
             set
             {
-                // Nullable<Point> uses lifted comparison here. null equals null, null never equals
+                // Point? uses lifted comparison here. null equals null, null never equals
                 // any Point, and two Points compare by X and Y. Assigning null over a set offset
                 // therefore notifies.
                 if (this.numericToolValueLabelOffset != value)
@@ -1127,11 +1143,11 @@ namespace Synetors.Win.UltraWinRadialMenu
             {
                 // Slot 15 follows ToolTipAppearance at 14 in the array, while the properties in
                 // this file are ordered by name.
-                return base.AppearanceManager.GetAppearance(15);
+                return this.GetAppearance(ToolSettingsPropertyIds.ValueListAppearance);
             }
             set
             {
-                base.AppearanceManager.SetAppearance(15, value);
+                base.AppearanceManager.SetAppearance((int)ToolSettingsPropertyIds.ValueListAppearance, value);
             }
         }
 
@@ -1146,13 +1162,13 @@ namespace Synetors.Win.UltraWinRadialMenu
 
         protected internal bool ShouldSerializeValueListAppearance()
         {
-            return base.AppearanceManager.ShouldSerializeAppearance(15);
+            return base.AppearanceManager.ShouldSerializeAppearance((int)ToolSettingsPropertyIds.ValueListAppearance);
         }
 
         [EditorBrowsable(EditorBrowsableState.Advanced)]
         public void ResetValueListAppearance()
         {
-            base.AppearanceManager.ResetAppearance(15);
+            base.AppearanceManager.ResetAppearance((int)ToolSettingsPropertyIds.ValueListAppearance);
         }
 
         [LocalizedCategory("LC_Behavior"), LocalizedDescription("LD_ToolSettings_P_ShowToolTips")]
@@ -1191,11 +1207,11 @@ namespace Synetors.Win.UltraWinRadialMenu
             get
             {
                 // Slot 14, which sits before ValueListAppearance in AppearanceManagerPropIds.
-                return base.AppearanceManager.GetAppearance(14);
+                return this.GetAppearance(ToolSettingsPropertyIds.ToolTipAppearance);
             }
             set
             {
-                base.AppearanceManager.SetAppearance(14, value);
+                base.AppearanceManager.SetAppearance((int)ToolSettingsPropertyIds.ToolTipAppearance, value);
             }
         }
 
@@ -1210,13 +1226,13 @@ namespace Synetors.Win.UltraWinRadialMenu
 
         protected internal bool ShouldSerializeToolTipAppearance()
         {
-            return base.AppearanceManager.ShouldSerializeAppearance(14);
+            return base.AppearanceManager.ShouldSerializeAppearance((int)ToolSettingsPropertyIds.ToolTipAppearance);
         }
 
         [EditorBrowsable(EditorBrowsableState.Advanced)]
         public void ResetToolTipAppearance()
         {
-            base.AppearanceManager.ResetAppearance(14);
+            base.AppearanceManager.ResetAppearance((int)ToolSettingsPropertyIds.ToolTipAppearance);
         }
 
         /// <summary>
@@ -1231,9 +1247,9 @@ namespace Synetors.Win.UltraWinRadialMenu
                 // to AppearanceManager. Appearance is 0, HotTrackAppearance is 1, the centre
                 // button slots are 2 to 7, the drill-down slots are 8 and 9, and the inner tool
                 // area slots are 10 to 12. NumericToolValueAppearance is 13, ToolTipAppearance 14,
-                // ValueListAppearance 15 and NumericGaugeToolTickmarkLabelAppearance 16 (0x10).
-                // Reordering or inserting an entry shifts every later slot, so the literal indices
-                // in the properties must move with it.
+                // ValueListAppearance 15 and NumericGaugeToolTickmarkLabelAppearance 16.
+                // Reordering or inserting an entry shifts every later slot, so the
+                // ToolSettingsPropertyIds values must move with it.
                 return new Enum[] {
                     ToolSettingsPropertyIds.Appearance,
                     ToolSettingsPropertyIds.HotTrackAppearance,
@@ -1260,8 +1276,8 @@ namespace Synetors.Win.UltraWinRadialMenu
         {
             // The id is cast straight to an int and used as the slot index. This reaches the right
             // appearance only when the enum value equals the id's position in
-            // AppearanceManagerPropIds. For example, DrillDownButtonAppearance must equal 8 to
-            // match its setter's SetAppearance(8, ...).
+            // AppearanceManagerPropIds. For example, DrillDownButtonAppearance must equal 8, its
+            // position there.
             return base.AppearanceManager.GetAppearance((int)toolSettingsPropertyId);
         }
 
