@@ -1,7 +1,7 @@
 // Stands in for Microsoft SQL Server for BrateRo's tests and local runs: a TDS 7.4 server on
 // 127.0.0.1 that keeps its data in a SQLite file and answers what System.Data.SqlClient sends
 // (prelogin, login, SQL batches, sp_executesql, transactions).
-// Usage: SqlServer --port 14333 --schema 001_BrateRo/src/Schema.sql --data /tmp/brateRo.sqlite
+// Usage: SqlServer --port 14333 --schema BrateRo/src/Schema.sql --data /tmp/brateRo.sqlite
 using System.Net;
 using System.Net.Sockets;
 using System.Text;
